@@ -1,5 +1,5 @@
 Imports TaoBaoCommon
-Imports System.Data.OleDb
+Imports JetOleDb
 ''' <summary>
 ''' Data access for tblTaoBaoItem. Every method runs on the caller's connection, which must
 ''' already be open, and none of them closes it.

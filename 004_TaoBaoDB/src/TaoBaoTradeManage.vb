@@ -1,5 +1,5 @@
 Imports TaoBaoCommon
-Imports System.Data.OleDb
+Imports JetOleDb
 Public Class TaoBaoTradeManage
     Public Shared Sub InsertTaobaoTrade(ByVal conn As OleDbConnection, ByVal itemid As Long, ByVal Trade As TaoBaoTrade)
         Dim comm As New OleDbCommand
