@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports TaoBaoCommon.CatchWebContent
 Imports TaoBaoDB
 Imports TaoBaoDB.CatchData
@@ -16,7 +16,7 @@ Public Class CatchShop
         Dim idx As Integer
         strDate = "http://www.time.ac.cn/stime.asp"
         Try
-            strContent = CatchWebContent(strDate)
+            strContent = GetContent(strDate)
         Catch exp As Exception
             Throw New Exception("请跟开发人员联系，获取时间有错误(下载)！")
         End Try
@@ -27,7 +27,7 @@ Public Class CatchShop
         strDate = strDate.Substring(0, idx + 1)
         Return (CDate(strDate))
     End Function
-    Public Shared Sub CatchShop(ByVal fname As String)
+    Public Shared Sub CatchShopGoodsData(ByVal fname As String)
         Dim conn As OleDbConnection = Nothing
         Dim taobaoshop As TaoBaoCommon.TaoBaoShop
         Dim sw As New Stopwatch()
@@ -70,7 +70,7 @@ Public Class CatchShop
                     ''读出某页的数据
                     RaiseEvent OnReportInfo("第" + CStr(j) + "页  " + "商品数据正在下载")
                     CurrURL = taobaoshop.url + "?search=y&price1=&price2=&pageNum=" & j & "&scid=&keyword=&orderType=_time&viewType=&isNew=&ends="
-                    strHTML = CatchWebContent(CurrURL)
+                    strHTML = GetContent(CurrURL)
                     i = 0
                     Do While CheckTaobao(strHTML)
                         i += 1
@@ -78,7 +78,7 @@ Public Class CatchShop
                         ' a throttle page; n retries wait n(n+1) seconds in total.
                         Threading.Thread.Sleep(2000 * i)
                         RaiseEvent OnReportInfo("淘宝控制访问次数,正在等待" + CStr(i * 2) + "秒后再访问．．．")
-                        strHTML = CatchWebContent(CurrURL)
+                        strHTML = GetContent(CurrURL)
                     Loop
                     ' The site's no-results text marks the page after the last one.
                     If strHTML.IndexOf("没有对应的宝贝") >= 0 Then Exit Do
@@ -180,13 +180,13 @@ Public Class CatchShop
             End If
         Next
         ''获取主内容
-        strHTML = CatchWebContent(item.url)
+        strHTML = GetContent(item.url)
         j = 0
         Do While CheckTaobao(strHTML)
             j += 1
             Threading.Thread.Sleep(2000 * j)
             RaiseEvent OnReportInfo("淘宝控制访问次数,正在等待" + CStr(j * 2) + "秒后再访问．．．")
-            strHTML = CatchWebContent(item.url)
+            strHTML = GetContent(item.url)
         Loop
 
         ''获取成交链接
@@ -208,12 +208,12 @@ Public Class CatchShop
         strViewURL = CatchViewUrl(strHTML)
         If strViewURL.Length > 0 Then
             j = 0
-            strHTML = CatchWebContent(strViewURL)
+            strHTML = GetContent(strViewURL)
             Do While CheckTaobao(strHTML)
                 j += 1
                 Threading.Thread.Sleep(2000 * j)
                 RaiseEvent OnReportInfo("淘宝控制访问次数,正在等待" + CStr(j * 2) + "秒后再访问．．．")
-                strHTML = CatchWebContent(strViewURL)
+                strHTML = GetContent(strViewURL)
             Loop
             item.ViewCount = CatchViewCount(strHTML)
 
@@ -257,7 +257,7 @@ Public Class CatchShop
 Catchagain:
             Try
                 i += 1
-                strHTML = CatchWebContent(currUrl)
+                strHTML = GetContent(currUrl)
             Catch exp As Exception
                 ' Network failures retry with waits of 1, 2, 3... seconds. The 200th consecutive
                 ' failure throws, after 19,900 seconds of waiting.
@@ -279,7 +279,7 @@ Tryagain:
                 RaiseEvent OnReportInfo("淘宝控制访问次数,正在等待" + CStr(i * 2) + "秒后再访问．．．")
                 Threading.Thread.Sleep(i * 2000)
                 Try
-                    strHTML = CatchWebContent(currUrl)
+                    strHTML = GetContent(currUrl)
                 Catch exp As Exception
                     strHTML = ""
                 End Try

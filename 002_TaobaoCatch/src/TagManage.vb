@@ -1,5 +1,5 @@
 Imports System.Text
-Imports System.Management
+Imports Wmi
 
 Public Class TagManage
     Public Shared Function GetTag() As String

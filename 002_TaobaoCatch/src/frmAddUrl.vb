@@ -31,7 +31,7 @@ Public Class frmAddUrl
             strHTML = ""
             Me.Cursor = Cursors.WaitCursor
             Try
-                strHTML = CatchWebContent(url)
+                strHTML = GetContent(url)
             Catch exp As Exception
                 MsgBox("无法打开店铺地址，请检查店铺地址正确性,及是否可以打开,还有本地网络情况.错误消息:" + exp.Message + "！", MsgBoxStyle.OkOnly, "提示")
                 Me.Cursor = Cursors.Default

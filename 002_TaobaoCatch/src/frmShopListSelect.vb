@@ -11,7 +11,7 @@ Public Class frmShopListSelect
 
     Private Sub frmShopListSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
-            Dim conn As System.Data.OleDb.OleDbConnection = Nothing
+            Dim conn As JetOleDb.OleDbConnection = Nothing
             '载入店铺列表
             Me.CheckedListBox1.Items.Clear()
             Dim b As Boolean

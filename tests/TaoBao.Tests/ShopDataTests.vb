@@ -74,8 +74,8 @@ Public Class TaoBaoItemManageTests
         Assert.Equal({"http://item.taobao.com/item.htm?id=7", "茶杯 & 茶壶", "一口价", "5天", item.TradeUrl}, _
                      {stored.url, stored.title, stored.pricetype, stored.remaindate, stored.TradeUrl})
         Assert.Equal(9.9, stored.Price)
-        Assert.Equal(New Object() {12L, 0L}, Query("小白", "select ViewCount from tblTaoBaoItem order by itemid desc"))
-        Assert.Equal(#12/8/2026 10:00:00 AM#, Query("小白", "select lastUpdate from tblTaoBaoItem where itemid=7")(0))
+        Assert.Equal({"12|0"}, Query("小白", "select ViewCount,CollectionCount from tblTaoBaoItem where itemid=7"))
+        Assert.Equal({"2026-12-08 10:00:00|2026-12-01 00:00:00"}, Query("小白", "select lastUpdate,UpdateDate from tblTaoBaoItem where itemid=7"))
     End Sub
 End Class
 
@@ -97,7 +97,7 @@ Public Class TaoBaoTradeManageTests
         TaoBaoTradeManage.InsertTaobaoTrade(conn, 3, Trade(#3/1/2026#, 1))
         Assert.Equal(#1/5/2026 9:30:00 AM#, TaoBaoTradeManage.GetLastTradeDate(conn, 2))
         conn.Close()
-        Assert.Equal(New Object() {"买家甲"}, Query("小白", "select distinct buyernick from tblTaoBaoTrade"))
+        Assert.Equal({"买家甲|3心|10.5|1"}, Query("小白", "select distinct buyernick,buyernickLevel,Price,amount from tblTaoBaoTrade"))
     End Sub
 
     <Fact>
@@ -113,6 +113,6 @@ Public Class TaoBaoTradeManageTests
         TaoBaoTradeManage.InsertTaobaoTrade(conn, 3, Trade(Date.Today.AddDays(-31), 4))
         TaoBaoTradeManage.UpdagteTradeAmount30(conn)
         conn.Close()
-        Assert.Equal(New Object() {3L, 0L, 0L}, Query("小白", "select tradecount3 from tblTaoBaoItem order by itemid"))
+        Assert.Equal({"3", "0", "0"}, Query("小白", "select tradecount3 from tblTaoBaoItem order by itemid"))
     End Sub
 End Class

@@ -11,18 +11,21 @@ Public MustInherit Class ShopFolderTest
     End Sub
 
     ''' <summary>
-    ''' Runs a query on the shop's own file and gives its first column, row by row.
+    ''' Runs a query on the shop's own file and gives each row's values joined by "|", with dates
+    ''' as yyyy-MM-dd HH:mm:ss.
     ''' </summary>
-    Protected Function Query(ByVal shop As String, ByVal sql As String) As List(Of Object)
+    Protected Function Query(ByVal shop As String, ByVal sql As String) As List(Of String)
         Dim conn As JetOleDb.OleDbConnection = ShopManage.OpenShop(shop)
-        Dim comm As New JetOleDb.OleDbCommand With {.Connection = conn, .CommandText = sql}
-        Dim dr As JetOleDb.OleDbDataReader = comm.ExecuteReader
-        Dim values As New List(Of Object)
-        While dr.Read
-            values.Add(dr(0))
-        End While
+        Dim da As New JetOleDb.OleDbDataAdapter
+        da.SelectCommand = New JetOleDb.OleDbCommand With {.Connection = conn, .CommandText = sql}
+        Dim ds As New DataSet
+        da.Fill(ds)
         conn.Close()
-        Return values
+        Dim rows As New List(Of String)
+        For Each row As DataRow In ds.Tables(0).Rows
+            rows.Add(String.Join("|", Array.ConvertAll(row.ItemArray, Function(v) If(TypeOf v Is Date, CDate(v).ToString("yyyy-MM-dd HH:mm:ss"), v.ToString))))
+        Next
+        Return rows
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
