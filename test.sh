@@ -14,7 +14,7 @@ dotnet build TaoBao.slnx
 status=0
 export http_proxy=http://127.0.0.1:$port TAOBAO_SITE_DATA=$work/site.json
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
-xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+timeout 1800 xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
     tests/TaoBaoCommon.Tests/bin/Debug/net48/TaoBaoCommon.Tests.dll \
     tests/TaoBao.Tests/bin/Debug/net48/TaoBao.Tests.dll -parallel none | tee "$work/out" || status=$?
 awk '/GRAND TOTAL:/ { print $3 - $4 - $5 - $6 " passed, " $4 + $5 " failed, " $6 " skipped" }' "$work/out"

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 ''' <summary>
 ''' Each report fills the given grid in ShowData; ClearData detaches whatever ShowData hooked onto
 ''' that grid.

@@ -1,11 +1,11 @@
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports TaoBaoCommon
 ''' <summary>
 ''' Daily sales report: one row per calendar day, with drill-down dialogs for that day's trades, a
 ''' buyer's history or an item's history.
 ''' </summary>
 Public Class ReportBaseInfo
-    Implements TaoBaoCommon.IReport
+    Implements IReport
     Private _dgv As DataGridView
     ''' <summary>
     ''' Set only while a day's detail dialog is open, and reset to Nothing afterwards, so the
@@ -14,7 +14,7 @@ Public Class ReportBaseInfo
     Private _dgvsub As DataGridView
     Private _Conn As OleDbConnection
 
-    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements TaoBaoCommon.IReport.ShowData
+    Public Sub ShowData(ByVal conn As JetOleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements IReport.ShowData
         Dim cmd As New OleDbCommand
         Dim da As New OleDbDataAdapter
         Dim ds As New DataSet
@@ -223,7 +223,7 @@ Public Class ReportBaseInfo
     ''' Detaches what ShowData attached; ShowData must have run first, since _dgv is otherwise
     ''' Nothing.
     ''' </summary>
-    Public Sub ClearData() Implements TaoBaoCommon.IReport.ClearData
+    Public Sub ClearData() Implements IReport.ClearData
         RemoveHandler _dgv.MouseClick, AddressOf dgv_MouseClick
         RemoveHandler _dgv.DoubleClick, AddressOf dgv_DoubleClick
     End Sub

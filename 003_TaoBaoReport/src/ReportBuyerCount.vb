@@ -1,16 +1,16 @@
 Imports System.Data
-Imports System.Data.OleDb
+Imports JetOleDb
 Imports TaoBaoCommon
 ''' <summary>
 ''' Buyer-frequency report: one row per number of purchases, giving how many buyers bought that
 ''' often, with drill-down to those buyers.
 ''' </summary>
 Public Class ReportBuyerCount
-    Implements TaoBaoCommon.IReport
+    Implements IReport
     Private _dgv As DataGridView
     Private _Conn As OleDbConnection
     Private _dgvsub As DataGridView
-    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements TaoBaoCommon.IReport.ShowData
+    Public Sub ShowData(ByVal conn As JetOleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements IReport.ShowData
         Dim cmd As New OleDbCommand
         Dim da As New OleDbDataAdapter
         Dim ds As New DataSet
@@ -39,7 +39,7 @@ Public Class ReportBuyerCount
     ''' <summary>
     ''' Requires ShowData to have run first, since _dgv is otherwise Nothing.
     ''' </summary>
-    Public Sub ClearData() Implements TaoBaoCommon.IReport.ClearData
+    Public Sub ClearData() Implements IReport.ClearData
         RemoveHandler _dgv.MouseClick, AddressOf dgv_MouseClick
         RemoveHandler _dgv.DoubleClick, AddressOf dgv_DoubleClick
     End Sub

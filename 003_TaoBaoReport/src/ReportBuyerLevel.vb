@@ -1,5 +1,5 @@
 Imports TaoBaoDB
-Imports System.Data.OleDb
+Imports JetOleDb
 
 ''' <summary>
 ''' Buyer rating report. The right-click menu or a double-click lists the buyers at the selected
@@ -12,7 +12,7 @@ Public Class ReportBuyerLevel
     Private _Conn As OleDbConnection
 
 
-    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements IReport.ShowData
+    Public Sub ShowData(ByVal conn As JetOleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements IReport.ShowData
         Dim cmd As New OleDbCommand
         Dim da As New OleDbDataAdapter
         Dim ds As New DataSet

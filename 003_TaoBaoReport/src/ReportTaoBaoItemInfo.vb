@@ -1,5 +1,5 @@
 Imports TaoBaoDB
-Imports System.Data.OleDb
+Imports JetOleDb
 
 ''' <summary>
 ''' Item sales report. A right-click menu offers trade details, the item's web page or copy, and a
@@ -11,7 +11,7 @@ Public Class ReportTaoBaoItemInfo
     Private _Conn As OleDbConnection
     Private _dgvsub As DataGridView
 
-    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements IReport.ShowData
+    Public Sub ShowData(ByVal conn As JetOleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements IReport.ShowData
         Dim cmd As New OleDbCommand
         Dim da As New OleDbDataAdapter
         Dim ds As New DataSet

@@ -1,10 +1,10 @@
 Imports TaoBaoDB
-Imports System.Data.OleDb
+Imports JetOleDb
 
 Public Class ReportTradeDateTime
     Implements IReport
 
-    Public Sub ShowData(ByVal conn As System.Data.OleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements IReport.ShowData
+    Public Sub ShowData(ByVal conn As JetOleDb.OleDbConnection, ByVal dgv As System.Windows.Forms.DataGridView) Implements IReport.ShowData
         Dim cmd As New OleDbCommand
         Dim da As New OleDbDataAdapter
         Dim ds As New DataSet
