@@ -76,7 +76,7 @@ namespace Wmi
         private readonly string _name;
         private readonly object _value;
 
-        public ManagementObject(string name, object value)
+        internal ManagementObject(string name, object value)
         {
             _name = name;
             _value = value;
