@@ -13,7 +13,7 @@ trap 'kill $site; rm -rf "$work"' EXIT
 dotnet build TaoBao.slnx
 status=0
 export http_proxy=http://127.0.0.1:$port TAOBAO_SITE_DATA=$work/site.json
-packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
+packages=$(dotnet nuget locals global-packages --list | sed -n 's/^global-packages: //p')
 timeout 1800 xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
     tests/TaoBaoCommon.Tests/bin/Debug/net48/TaoBaoCommon.Tests.dll \
     tests/TaoBao.Tests/bin/Debug/net48/TaoBao.Tests.dll -parallel none | tee "$work/out" || status=$?
