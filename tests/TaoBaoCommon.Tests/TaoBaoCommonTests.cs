@@ -103,7 +103,7 @@ namespace TaoBaoCommon.Tests
         [Fact]
         public async Task GetContentSendsGetAndPost()
         {
-            int port = 18000 + System.Diagnostics.Process.GetCurrentProcess().Id % 1000;
+            int port = 19000 + System.Diagnostics.Process.GetCurrentProcess().Id % 1000;
             string prefix = "http://127.0.0.1:" + port + "/";
             using (var listener = new HttpListener())
             {
