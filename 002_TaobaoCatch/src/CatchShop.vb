@@ -139,13 +139,15 @@ Public Class CatchShop
     End Sub
     ''' <summary>
     ''' Compacts into temp.yyy beside the database and then swaps it in. The destination is deleted
-    ''' first because compaction needs a path that does not exist yet.
+    ''' first because compaction needs a path that does not exist yet. A copy of the database is
+    ''' kept in tmpPath1, and put back if compacting or swapping fails.
     ''' </summary>
     Public Shared Sub CompactDB(ByVal dbPath As String)
         Dim tmpPath As String = Left(dbPath, InStrRev(dbPath, "\")) + "temp.yyy"
         Dim tmpPath1 As String = tmpPath + "temp1.yyy"
         System.IO.File.Delete(tmpPath)
         System.IO.File.Delete(tmpPath1)
+        System.IO.File.Copy(dbPath, tmpPath1)
 
         Dim objJetDB As Object
         Try

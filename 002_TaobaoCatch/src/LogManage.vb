@@ -22,10 +22,14 @@ Public Class LogManage
         Monitor.Enter(strpath)
         Dim dtime As DateTime = DateTime.Now
         Dim filePath As String = strpath & "\" & subname & "\" & nick & ".log"
-        Dim file As IO.StreamWriter
-        file = IO.File.AppendText(filePath)
-        file.WriteLine(strInfo)
-        file.Close()
-        Monitor.Exit(strpath)
+        Dim file As IO.StreamWriter = Nothing
+        Try
+            file = IO.File.AppendText(filePath)
+            file.WriteLine(strInfo)
+        Finally
+            ' Also when the file cannot be opened or written, so other threads are not blocked.
+            If file IsNot Nothing Then file.Close()
+            Monitor.Exit(strpath)
+        End Try
     End Sub
 End Class

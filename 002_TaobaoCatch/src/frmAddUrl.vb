@@ -62,6 +62,7 @@ Public Class frmAddUrl
             m_Ret = strAuthor
             Close()
         Catch exp As Exception
+            Me.Cursor = Cursors.Default
             MsgBox(exp.Message)
         End Try
 

@@ -103,18 +103,19 @@ Public Class frmMain
             ' Taken again for each shop, so a run that passes midnight logs into the new day's
             ' folder.
             _logSubName = Date.Now.ToShortDateString
-            ToolStripStatusLabel1.Text = "正在下载" & _fname & "店铺数据..."
+            setstatuslabeltext("正在下载" & _fname & "店铺数据...")
             ' The folder is created before downloading, because the report events append logs to
             ' it during the download.
             LogManage.CreateSubFolder(_logSubName)
             CatchShop.CatchShopGoodsData(fnames(i))
         Next
-        ToolStripStatusLabel1.Text = "就绪"
+        setstatuslabeltext("就绪")
         _fname = ""
         setopenmenuitemenable(True)
         If blnCloseComputer Then
             Dim frmAutoCloseComputer As New frmAutoCloseComputer
-            frmAutoCloseComputer.ShowDialog()
+            ' Shown on the UI thread, so that it is modal over this form.
+            Me.Invoke(New MethodInvoker(AddressOf frmAutoCloseComputer.ShowDialog))
         Else
             MsgBox("下载完成！", MsgBoxStyle.OkOnly, "提示")
         End If
@@ -127,6 +128,14 @@ Public Class frmMain
             Me.Invoke(sd, value)
         Else
             开ToolStripMenuItem.Enabled = value
+        End If
+    End Sub
+    Public Sub setstatuslabeltext(ByVal value As String)
+        ' Called from the worker thread, so the change is passed to the UI thread.
+        If Me.InvokeRequired Then
+            Me.Invoke(New dgReportLog(AddressOf setstatuslabeltext), value)
+        Else
+            ToolStripStatusLabel1.Text = value
         End If
     End Sub
     Private Sub cs_OnReportErr(ByVal strErr As String) Handles cs.OnReportErr

@@ -10,8 +10,8 @@ Public Class frmShopListSelect
     Public _Selectedfnames As New List(Of String)
 
     Private Sub frmShopListSelect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim conn As JetOleDb.OleDbConnection = Nothing
         Try
-            Dim conn As JetOleDb.OleDbConnection = Nothing
             '载入店铺列表
             Me.CheckedListBox1.Items.Clear()
             Dim b As Boolean
@@ -31,6 +31,7 @@ Public Class frmShopListSelect
                 conn.Close()
             Next
         Catch ex As Exception
+            If conn IsNot Nothing Then conn.Close()
             MsgBox(ex.Message, , "提示")
         End Try
     End Sub

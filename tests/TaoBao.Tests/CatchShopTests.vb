@@ -1,3 +1,5 @@
+Imports System.Reflection
+Imports System.Threading
 Imports TaobaoCatch
 Imports TaoBaoDB
 
@@ -73,5 +75,74 @@ Public Class CatchShopTests
         Download()
         Assert.Contains(Reports, Function(r) r.StartsWith("小白下载失败"))
         Assert.Equal(before, IO.File.ReadAllBytes(Folder & "/小白.yyy"))
+    End Sub
+
+    <Fact>
+    Public Sub AFailedCompactionKeepsTheDatabase()
+        Dim path As String = Folder & "\坏.yyy"
+        IO.File.WriteAllText(path, "不是数据库")
+        CatchShop.CompactDB(path)
+        Assert.Equal("不是数据库", IO.File.ReadAllText(path))
+    End Sub
+
+    <Fact>
+    Public Sub ALogThatCannotBeWrittenDoesNotBlockTheNext()
+        Assert.ThrowsAny(Of IO.IOException)(Sub() LogManage.AppendLog("没有的文件夹", "小白", "一"))
+        Dim other As New Thread(Sub()
+                                    Try
+                                        LogManage.AppendLog("没有的文件夹", "小白", "二")
+                                    Catch exp As IO.IOException
+                                    End Try
+                                End Sub) With {.IsBackground = True}
+        other.Start()
+        Assert.True(other.Join(5000))
+    End Sub
+
+    ''' <summary>
+    ''' Runs the main form's download of 小白 with 关机 chosen, on a worker thread as its menu does,
+    ''' and notes what the status text and the shutdown dialog do on any other thread than the form's.
+    ''' </summary>
+    <Fact>
+    Public Sub TheMainFormDownloadsAndShowsItsProgressOnItsOwnThread()
+        WriteShop(0, Item(5))
+        GetType(LogManage).GetField("strpath", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Folder)
+        Using frm As New frmMain
+            frm.Show()
+            GetType(frmMain).GetField("blnCloseComputer", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, True)
+            Dim status As ToolStripItem = CType(frm.Controls.Find("StatusStrip1", True)(0), StatusStrip).Items("ToolStripStatusLabel1")
+            Dim onWorker As New List(Of String)
+            Dim ui As Thread = Thread.CurrentThread
+            AddHandler status.TextChanged, Sub() If Thread.CurrentThread IsNot ui Then onWorker.Add(status.Text)
+            Dim dialogs As Integer = 0
+            Dim timer As New Windows.Forms.Timer With {.Interval = 50}
+            AddHandler timer.Tick, Sub()
+                                       For Each dialog As Form In Application.OpenForms
+                                           If TypeOf dialog Is frmAutoCloseComputer Then
+                                               dialogs += 1
+                                               If dialog.InvokeRequired Then onWorker.Add(dialog.Text)
+                                               dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.Close))
+                                               timer.Stop()
+                                               Exit For
+                                           End If
+                                       Next
+                                   End Sub
+            timer.Start()
+            Dim catchShops As MethodInfo = GetType(frmMain).GetMethod("CatchShops", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim worker As New Thread(Sub() catchShops.Invoke(frm, {New List(Of String) From {"小白"}})) With {.IsBackground = True}
+            worker.Start()
+            Dim sw As Stopwatch = Stopwatch.StartNew
+            Do While worker.IsAlive And sw.ElapsedMilliseconds < 30000
+                Application.DoEvents()
+                Thread.Sleep(10)
+            Loop
+            timer.Dispose()
+            ' Detaches the form from CatchShop's shared events, which the later tests raise.
+            GetType(frmMain).GetProperty("cs", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, Nothing)
+            Assert.False(worker.IsAlive)
+            Assert.Equal({"1"}, Query("小白", "select count(*) from tblTaoBaoItem"))
+            Assert.Equal(1, dialogs)
+            Assert.Empty(onWorker)
+            Assert.Equal("就绪", status.Text)
+        End Using
     End Sub
 End Class
