@@ -117,6 +117,7 @@ Public Class ReportBaseInfo
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         RemoveHandler _dgvsub.DoubleClick, AddressOf dgvsub_DoubleClick
         _dgvsub = Nothing
+        frm.Dispose()
 
     End Sub
 
@@ -187,6 +188,7 @@ Public Class ReportBaseInfo
 
         frm.Width = 760
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub viewTrade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -208,6 +210,7 @@ Public Class ReportBaseInfo
         frm.dgv.Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.dgv.Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
     Private Sub ie_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -81,11 +81,11 @@ Public Class ReportBuyerCount
         Dim da As New OleDbDataAdapter
         Dim ds As New DataSet
         cmd.Connection = _Conn
-        ' Grouping includes buyernickLevel, so the count here is per nick-and-level pair, while
-        ' ShowData counts per nick alone.
-        cmd.CommandText = "select buyernick as 买家,buyernickLevel as 信誉级别 " _
+        ' Counts per nick alone, as ShowData does; a buyer whose trades carry several levels is
+        ' listed once, with the largest of them as text.
+        cmd.CommandText = "select buyernick as 买家,max(buyernickLevel) as 信誉级别 " _
                         & " from  tblTaoBaoTrade " _
-                        & " group by buyernick,buyernickLevel" _
+                        & " group by buyernick" _
                         & " having count(*)=" & buyercount
         da.SelectCommand = cmd
         da.Fill(ds)
@@ -101,6 +101,7 @@ Public Class ReportBuyerCount
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         RemoveHandler _dgvsub.DoubleClick, AddressOf dgvsub_DoubleClick
         _dgvsub = Nothing
+        frm.Dispose()
     End Sub
 
     Private Sub dgvsub_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -159,6 +160,7 @@ Public Class ReportBuyerCount
 
         frm.Width = 760
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
 End Class

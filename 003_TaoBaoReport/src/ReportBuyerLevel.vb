@@ -91,6 +91,7 @@ Public Class ReportBuyerLevel
         frmSub.ShowDialog()
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         _dgvsub = Nothing
+        frmSub.Dispose()
     End Sub
     Private Sub dgvsub_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If e.Button = MouseButtons.Right Then

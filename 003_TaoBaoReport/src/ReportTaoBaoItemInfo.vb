@@ -141,6 +141,7 @@ Public Class ReportTaoBaoItemInfo
         frmSub.ShowDialog()
         RemoveHandler _dgvsub.MouseClick, AddressOf dgvsub_MouseClick
         _dgvsub = Nothing
+        frmSub.Dispose()
     End Sub
 
 End Class

@@ -51,15 +51,40 @@ Public Class ReportTests
     ''' <summary>
     ''' Shows the report in a grid on a shown form, as the main form does, and gives the grid's rows.
     ''' </summary>
-    Private Function Show(ByVal report As IReport) As List(Of String)
+    Private Function Show(ByVal report As IReport, Optional ByVal open As String = Nothing) As List(Of String)
         Using frm As New Form, conn = ShopManage.OpenShop("小白")
             Dim dgv As New DataGridView With {.Dock = DockStyle.Fill}
             frm.Controls.Add(dgv)
             frm.Show()
             report.ShowData(conn, dgv)
+            Dim shown As List(Of String) = Rows(dgv)
+            If open IsNot Nothing Then shown = DoubleClick(dgv, shown.FindIndex(Function(r) r.StartsWith(open)))
             report.ClearData()
-            Return Rows(dgv)
+            Return shown
         End Using
+    End Function
+
+    ''' <summary>
+    ''' Double-clicks a row of the grid as a user does, and gives the rows of the dialog that opens.
+    ''' </summary>
+    Private Shared Function DoubleClick(ByVal dgv As DataGridView, ByVal row As Integer) As List(Of String)
+        Dim shown As List(Of String) = Nothing
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each dialog As Form In Application.OpenForms
+                                       If TypeOf dialog Is frmReportSub Then
+                                           timer.Stop()
+                                           shown = Rows(CType(dialog.Controls.Find("dgv", True)(0), DataGridView))
+                                           dialog.Close()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+        dgv.CurrentCell = dgv.Rows(row).Cells(1)
+        timer.Start()
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, {EventArgs.Empty})
+        timer.Dispose()
+        Return shown
     End Function
 
     Private Shared Function Day(ByVal days As Integer) As String
@@ -102,6 +127,15 @@ Public Class ReportTests
         Dim rows As List(Of String) = Show(New ReportBuyerCount)
         rows.Sort()
         Assert.Equal({"1|购买1次的买家|1", "3|购买3次的买家|2"}, rows)
+    End Sub
+
+    <Fact>
+    Public Sub TheBuyersOfACountAreListedAsTheSummaryCountsThem()
+        Dim conn = ShopManage.OpenShop("小白")
+        AddTrade(conn, 3, "丁", "1心", 3, 1, Date.Today.AddDays(-3))
+        AddTrade(conn, 3, "丁", "2心", 3, 1, Date.Today.AddMinutes(30))
+        conn.Close()
+        Assert.Equal({"丁|2心"}, Show(New ReportBuyerCount, "2|"))
     End Sub
 
     <Fact>
