@@ -15,16 +15,18 @@ namespace TaoBaoCommon
             var webRequest = (HttpWebRequest)WebRequest.Create(strUrl);
             webRequest.Method = "GET";
             webRequest.ContentType = "application/x-www-form-urlencoded ";
-            var response = (HttpWebResponse)webRequest.GetResponse();
-            responseStream = response.GetResponseStream();
-            // The response is decoded with the system's default ANSI code page, not the charset
-            // the server declares, so pages in another encoding come back garbled.
-            StreamReader sr = new StreamReader(responseStream, Encoding.Default);
-            String allContect = sr.ReadToEnd();
-            sr.Close();
-            responseStream.Close();
-            webRequest.Abort();
-            return allContect;
+            using (var response = (HttpWebResponse)webRequest.GetResponse())
+            {
+                responseStream = response.GetResponseStream();
+                // The response is decoded with the system's default ANSI code page, not the charset
+                // the server declares, so pages in another encoding come back garbled.
+                StreamReader sr = new StreamReader(responseStream, Encoding.Default);
+                String allContect = sr.ReadToEnd();
+                sr.Close();
+                responseStream.Close();
+                webRequest.Abort();
+                return allContect;
+            }
         }
 
         public static string GetContent(string strUrl, string @params)
@@ -42,18 +44,22 @@ namespace TaoBaoCommon
                 // byte count, not the character count.
                 var requestBytes = Encoding.Default.GetBytes(@params);
                 webRequest.ContentLength = requestBytes.Length;
-                requestStream = webRequest.GetRequestStream();
-                requestStream.Write(requestBytes, 0, requestBytes.Length);
-                requestStream.Close();
+                using (requestStream = webRequest.GetRequestStream())
+                {
+                    requestStream.Write(requestBytes, 0, requestBytes.Length);
+                    requestStream.Close();
+                }
             }
-            var response = (HttpWebResponse)webRequest.GetResponse();
-            responseStream = response.GetResponseStream();
-            StreamReader sr = new StreamReader(responseStream, Encoding.Default);
-            String allContect = sr.ReadToEnd();
-            sr.Close();
-            responseStream.Close();
-            webRequest.Abort();
-            return allContect;
+            using (var response = (HttpWebResponse)webRequest.GetResponse())
+            {
+                responseStream = response.GetResponseStream();
+                StreamReader sr = new StreamReader(responseStream, Encoding.Default);
+                String allContect = sr.ReadToEnd();
+                sr.Close();
+                responseStream.Close();
+                webRequest.Abort();
+                return allContect;
+            }
         }
     }
 }
