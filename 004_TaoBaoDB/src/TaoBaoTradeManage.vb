@@ -48,11 +48,15 @@ Public Class TaoBaoTradeManage
         ' one 31 days ago is not.
         comm.CommandText = "select itemid,sum(amount) as tradecount3 from  tbltaobaotrade where datediff('d',tradedate,'" & Date.Today & "')<=30 group by itemid"
         Dim dr As OleDbDataReader = comm.ExecuteReader
-        While dr.Read
-            comm2.CommandText = "update tbltaobaoitem  set tradecount3=" & dr("tradecount3") & " where itemid=" & dr("Itemid")
-            comm2.ExecuteNonQuery()
-        End While
-        dr.Close()
-        comm.Dispose()
+        Try
+            While dr.Read
+                comm2.CommandText = "update tbltaobaoitem  set tradecount3=" & dr("tradecount3") & " where itemid=" & dr("Itemid")
+                comm2.ExecuteNonQuery()
+            End While
+        Finally
+            dr.Close()
+            comm.Dispose()
+            comm2.Dispose()
+        End Try
     End Sub
 End Class
