@@ -21,11 +21,11 @@ namespace TaoBaoCommon
                 // The response is decoded with the system's default ANSI code page, not the charset
                 // the server declares, so pages in another encoding come back garbled.
                 StreamReader sr = new StreamReader(responseStream, Encoding.Default);
-                String allContect = sr.ReadToEnd();
+                String allContent = sr.ReadToEnd();
                 sr.Close();
                 responseStream.Close();
                 webRequest.Abort();
-                return allContect;
+                return allContent;
             }
         }
 
@@ -54,11 +54,11 @@ namespace TaoBaoCommon
             {
                 responseStream = response.GetResponseStream();
                 StreamReader sr = new StreamReader(responseStream, Encoding.Default);
-                String allContect = sr.ReadToEnd();
+                String allContent = sr.ReadToEnd();
                 sr.Close();
                 responseStream.Close();
                 webRequest.Abort();
-                return allContect;
+                return allContent;
             }
         }
     }

@@ -9,12 +9,12 @@ namespace TaoBaoCommon
         /// Count repeats the replacements, but one pass already removes every match, so values
         /// above 1 change nothing; zero or less leaves the string as is.
         /// </summary>
-        public static string TrimVbCRLFVbTab(string str, long Count = 10, bool blnCrlf = true, bool bnlTab = true)
+        public static string TrimVbCRLFVbTab(string str, long Count = 10, bool blnCrlf = true, bool blnTab = true)
         {
             for (long i = 1; i <= Count; i++)
             {
                 if (blnCrlf) str = str.Replace("\r\n", " ");
-                if (bnlTab) str = str.Replace("\t", " ");
+                if (blnTab) str = str.Replace("\t", " ");
             }
             return str;
         }
@@ -40,24 +40,24 @@ namespace TaoBaoCommon
         private static string trimchar(string strvalue)
         {
             string stemp;
-            long idecvalue;
-            long ilength = Strings.Len(strvalue);
+            int idecvalue;
+            int ilength = Strings.Len(strvalue);
             StringBuilder stringBuilder = new StringBuilder();
-            for (long k = 1; k <= ilength; k++)
+            for (int k = 1; k <= ilength; k++)
             {
                 // Strings.Mid is 1-based, hence k starts at 1.
-                stemp = Strings.Mid(strvalue, (int)k, 1);
+                stemp = Strings.Mid(strvalue, k, 1);
                 idecvalue = Strings.AscW(stemp);
                 // Control characters and the space (0 to 32) all become a plain space.
-                if (idecvalue >= 0 & idecvalue <= 32)
+                if (idecvalue >= 0 && idecvalue <= 32)
                 {
                     stemp = " ";
                 }
-                else if (idecvalue >= 65281 & idecvalue <= 65374)
+                else if (idecvalue >= 65281 && idecvalue <= 65374)
                 {
                     // Full-width forms 65281 to 65374 map to ASCII by subtracting 65248; for
                     // example 65313 becomes 65, the letter A.
-                    stemp = Strings.ChrW((int)(idecvalue - 65248)).ToString();
+                    stemp = Strings.ChrW(idecvalue - 65248).ToString();
                 }
                 stringBuilder.Append(stemp);
             }

@@ -13,14 +13,14 @@ namespace TaoBaoCommon
         {
             string retStr = "";
             // IndexOf with a string uses culture-sensitive comparison, not ordinal.
-            long ipos = strContent.IndexOf(strLeft);
+            int ipos = strContent.IndexOf(strLeft);
             if (ipos >= 0)
             {
-                retStr = strContent.Substring((int)(ipos + strLeft.Length));
+                retStr = strContent.Substring(ipos + strLeft.Length);
                 ipos = retStr.IndexOf(strRight);
-                if ((ipos >= 0) & (strRight.Length > 0))
+                if ((ipos >= 0) && (strRight.Length > 0))
                 {
-                    retStr = retStr.Substring(0, (int)ipos);
+                    retStr = retStr.Substring(0, ipos);
                 }
                 else
                 {
@@ -37,18 +37,18 @@ namespace TaoBaoCommon
         public static string ReadString(string strContent, string strLeft1, string strLeft2, string strRight)
         {
             string retStr = "";
-            long ipos = strContent.IndexOf(strLeft1);
+            int ipos = strContent.IndexOf(strLeft1);
             if (ipos >= 0)
             {
-                retStr = strContent.Substring((int)(ipos + strLeft1.Length));
+                retStr = strContent.Substring(ipos + strLeft1.Length);
                 ipos = retStr.IndexOf(strLeft2);
                 if (ipos >= 0)
                 {
-                    retStr = retStr.Substring((int)(ipos + strLeft2.Length));
+                    retStr = retStr.Substring(ipos + strLeft2.Length);
                     ipos = retStr.IndexOf(strRight);
-                    if ((ipos >= 0) & (strRight.Length > 0))
+                    if ((ipos >= 0) && (strRight.Length > 0))
                     {
-                        retStr = retStr.Substring(0, (int)ipos);
+                        retStr = retStr.Substring(0, ipos);
                     }
                     else
                     {
@@ -123,22 +123,22 @@ namespace TaoBaoCommon
         {
             // CRLF is replaced before lone CR and LF so a line break yields one space rather than
             // two.
-            strContent = Strings.Replace(strContent, "\r\n", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "\r", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "\n", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "\t", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "\t", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+            strContent = Strings.Replace(strContent, "\r\n", " ");
+            strContent = Strings.Replace(strContent, "\r", " ");
+            strContent = Strings.Replace(strContent, "\n", " ");
+            strContent = Strings.Replace(strContent, "\t", " ");
+            strContent = Strings.Replace(strContent, "\t", " ");
             // Space runs shrink in decreasing steps; very long runs may still leave more than one
             // space.
-            strContent = Strings.Replace(strContent, "        ", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "      ", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "    ", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "  ", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "  ", " ", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+            strContent = Strings.Replace(strContent, "        ", " ");
+            strContent = Strings.Replace(strContent, "      ", " ");
+            strContent = Strings.Replace(strContent, "    ", " ");
+            strContent = Strings.Replace(strContent, "  ", " ");
+            strContent = Strings.Replace(strContent, "  ", " ");
             // Runs after space collapsing so tags written as "< a >" end up "<a>".
-            strContent = Strings.Replace(strContent, "< ", "<", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, "</ ", "</", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
-            strContent = Strings.Replace(strContent, " >", ">", 1, -1, Microsoft.VisualBasic.CompareMethod.Binary);
+            strContent = Strings.Replace(strContent, "< ", "<");
+            strContent = Strings.Replace(strContent, "</ ", "</");
+            strContent = Strings.Replace(strContent, " >", ">");
             return strContent;
         }
     }

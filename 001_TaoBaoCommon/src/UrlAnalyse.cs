@@ -47,13 +47,13 @@ namespace TaoBaoCommon
             if (_params == null) return "";
             if (_params.Length == 0) return "";
             name = name + "=";
-            long i;
+            int i;
             string ParamValue = "";
             for (i = 0; i <= _params.Length - 1; i++)
             {
-                if (_params[(int)i].StartsWith(name,true,null))
+                if (_params[i].StartsWith(name,true,null))
                 {
-                    ParamValue = _params[(int)i].Substring(name.Length);
+                    ParamValue = _params[i].Substring(name.Length);
                     break;
                 }
             }
@@ -69,13 +69,13 @@ namespace TaoBaoCommon
             if (_params == null) return false;
             if (_params.Length == 0) return false;
             name = name + "=";
-            long i;
+            int i;
             for (i = 0; i <= _params.Length - 1; i++)
             {
-                if (_params[(int)i].StartsWith(name, true, null))
+                if (_params[i].StartsWith(name, true, null))
                 {
                     // The name keeps the caller's casing, not the original's.
-                    _params[(int)i] = name + value;
+                    _params[i] = name + value;
                     return true;
                 }
             }
