@@ -53,7 +53,6 @@ Public Class CatchShop
 
                 taobaoshop = TaoBaoDB.ShopManage.GetShop(conn)
 
-                TaoBaoItems = New List(Of TaoBaoCommon.TaoBaoItem)
                 TaoBaoItems = TaoBaoDB.TaoBaoItemManage.GetTaoBaoItems(conn)
 
                 j = 1
@@ -103,7 +102,7 @@ Public Class CatchShop
 
                 '===1.计算交易次数
                 TaoBaoDB.ShopManage.UpdateShop(conn)
-                TaoBaoDB.TaoBaoTradeManage.UpdagteTradeAmount30(conn)
+                TaoBaoDB.TaoBaoTradeManage.UpdateTradeAmount30(conn)
 
                 ' The connection is closed before compacting, since the database file is replaced
                 ' on disk.
@@ -243,7 +242,7 @@ Public Class CatchShop
     Private Shared Sub CatchTrades(ByVal conn As OleDbConnection, ByVal itemid As Long, ByVal TradeUrl As String, ByVal lasttradedate As DateTime)
         Dim urlAnalyse As New TaoBaoCommon.UrlAnalyse()
         Dim strHTML, currUrl As String
-        Dim tao_Trades As New List(Of TaoBaoCommon.TaoBaoTrade)
+        Dim tao_Trades As List(Of TaoBaoCommon.TaoBaoTrade)
         Dim k, p, i As Integer
         urlAnalyse.Analyse(TradeUrl)
         p = 1

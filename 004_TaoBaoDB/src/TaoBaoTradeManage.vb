@@ -32,7 +32,7 @@ Public Class TaoBaoTradeManage
     ''' <summary>
     ''' Recomputes tradecount3 as the units sold per listing over the last 30 days.
     ''' </summary>
-    Public Shared Sub UpdagteTradeAmount30(ByVal conn As OleDbConnection)
+    Public Shared Sub UpdateTradeAmount30(ByVal conn As OleDbConnection)
         Dim comm As New OleDbCommand
         comm.CommandType = CommandType.Text
         comm.Connection = conn

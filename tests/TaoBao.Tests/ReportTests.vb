@@ -24,7 +24,7 @@ Public Class ReportTests
         AddTrade(conn, 2, "乙", "1钻", 10.5, 1, Date.Today.AddDays(-1).AddMinutes(21 * 60 + 15))
         AddTrade(conn, 2, "乙", "1钻", 10.5, 1, Date.Today.AddMinutes(10))
         AddTrade(conn, 2, "丙", "3心", 10.5, 3, Date.Today.AddMinutes(9 * 60 + 45))
-        TaoBaoTradeManage.UpdagteTradeAmount30(conn)
+        TaoBaoTradeManage.UpdateTradeAmount30(conn)
         conn.Close()
     End Sub
 

@@ -101,7 +101,7 @@ Public Class TaoBaoTradeManageTests
     End Sub
 
     <Fact>
-    Public Sub UpdagteTradeAmount30CountsTheLast30Days()
+    Public Sub UpdateTradeAmount30CountsTheLast30Days()
         ShopManage.CreateShop("小白", "http://shop1.taobao.com/")
         Dim conn = ShopManage.OpenShop("小白")
         For id As Integer = 2 To 4
@@ -111,7 +111,7 @@ Public Class TaoBaoTradeManageTests
         TaoBaoTradeManage.InsertTaobaoTrade(conn, 2, Trade(Date.Now, 1))
         TaoBaoTradeManage.InsertTaobaoTrade(conn, 2, Trade(Date.Today.AddDays(-31).AddHours(23), 5))
         TaoBaoTradeManage.InsertTaobaoTrade(conn, 3, Trade(Date.Today.AddDays(-31), 4))
-        TaoBaoTradeManage.UpdagteTradeAmount30(conn)
+        TaoBaoTradeManage.UpdateTradeAmount30(conn)
         conn.Close()
         Assert.Equal({"3", "0", "0"}, Query("小白", "select tradecount3 from tblTaoBaoItem order by itemid"))
     End Sub
