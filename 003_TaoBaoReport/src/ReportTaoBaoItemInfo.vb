@@ -66,8 +66,8 @@ Public Class ReportTaoBaoItemInfo
             menu_Item_Check = New MenuItem("查看详细成交记录(&V)...")
             Dim menuItemSpace As MenuItem
             menuItemSpace = New MenuItem("-")
-            Dim Menu_ConsoleMsg_Info As MenuItem
-            Menu_ConsoleMsg_Info = New MenuItem("打开网页查看(&P)...")
+            Dim menu_Item_Open As MenuItem
+            menu_Item_Open = New MenuItem("打开网页查看(&P)...")
             Dim menuItemSpace1 As MenuItem
             menuItemSpace1 = New MenuItem("-")
             Dim menu_Item_Copy As MenuItem
@@ -75,11 +75,11 @@ Public Class ReportTaoBaoItemInfo
             menu_Item_Copy.Shortcut = Shortcut.CtrlC
             '将定制好的菜项添加到菜单中。
             AddHandler menu_Item_Check.Click, AddressOf viewdata_Click
-            AddHandler Menu_ConsoleMsg_Info.Click, AddressOf ie_Click
+            AddHandler menu_Item_Open.Click, AddressOf ie_Click
             popupMenu1 = New ContextMenu()
             popupMenu1.MenuItems.Add(menu_Item_Check)
             popupMenu1.MenuItems.Add(menuItemSpace)
-            popupMenu1.MenuItems.Add(Menu_ConsoleMsg_Info)
+            popupMenu1.MenuItems.Add(menu_Item_Open)
             popupMenu1.MenuItems.Add(menuItemSpace1)
             popupMenu1.MenuItems.Add(menu_Item_Copy)
             popupMenu1.Show(_dgv, e.Location)
