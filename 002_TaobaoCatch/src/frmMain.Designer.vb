@@ -241,5 +241,4 @@ Partial Class frmMain
     Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents T2222 As System.Windows.Forms.ToolStripMenuItem
 End Class
